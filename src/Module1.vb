@@ -140,7 +140,7 @@ Module Module1
             'RÉCUPERE LA LANGUE PAR DÉFAUT
             If DefaultLanguage = "FRANÇAIS" Then
                 ' French shows "Ko", "Mo" and "Go".
-                FileSizeFormat = "O"c
+                FileSizeFormat = "o"c
                 strFileSize = "octets"
             Else
                 FileSizeFormat = "B"c
