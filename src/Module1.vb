@@ -45,8 +45,8 @@ Module Module1
         Function DownloadFileWithProgress(ByVal URL As String, ByVal Location As String) As Boolean
             Dim response As WebResponse = Nothing
             Dim reader As Stream
+            Dim writer As FileStream = Nothing
             Try
-                Dim writer As FileStream = Nothing
                 ' VB array bounds are inclusive, so this holds 257 bytes, but each read uses only
                 ' the first 256.
                 Dim buff As Byte() = New Byte(256) {}
@@ -122,8 +122,10 @@ Module Module1
                 Return True
 
             Catch Ex As Exception
-                ' Any failure ends up here. The user sees message 17, HasError is set, and the
-                ' function returns False.
+                ' Any failure ends up here. The file and the response are closed, the user sees
+                ' message 17, HasError is set, and the function returns False.
+                If writer IsNot Nothing Then writer.Close()
+                If response IsNot Nothing Then response.Close()
                 MsgBox(GetText(17))
                 HasError = True
                 Exit Function

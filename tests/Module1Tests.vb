@@ -40,6 +40,8 @@ Public Class Module1Tests
 
         Assert.False(New WebFileDownloader().DownloadFileWithProgress("http://127.0.0.1:1/none", Target))
         Assert.True(HasError)
+        ' The failed download has closed the file it opened.
+        File.Open(Target, FileMode.Open, FileAccess.ReadWrite, FileShare.None).Close()
         Closer.Dispose()
         File.Delete(Target)
     End Sub
