@@ -134,7 +134,7 @@ Module Module1
         End Function
 
         Shared Function FormatFileSize(ByVal Size As Long) As String
-            Dim strFileSize As String
+            Dim strByteUnit As String
             Dim FileSizeFormat As Char
             Dim OneKo As Integer
             Dim OneMo As Integer
@@ -143,10 +143,10 @@ Module Module1
             If DefaultLanguage = "FRANÇAIS" Then
                 ' French shows "Ko", "Mo" and "Go".
                 FileSizeFormat = "o"c
-                strFileSize = "octets"
+                strByteUnit = "octets"
             Else
                 FileSizeFormat = "B"c
-                strFileSize = "bytes"
+                strByteUnit = "bytes"
             End If
 
             Try
@@ -154,7 +154,7 @@ Module Module1
                 OneMo = OneKo * OneKo
 
                 If Size < OneKo Then ' < 1 Ko
-                    FormatFileSize = Size.ToString("D") + " " + strFileSize
+                    FormatFileSize = Size.ToString("D") + " " + strByteUnit
                     Exit Function
                 End If
 
